@@ -636,9 +636,9 @@ Public Class fenlario_io
         Dim intLogLineNum As Integer
         If System.IO.File.Exists(strFilename) Then
           Dim fs As New StreamReader(strFilename, System.Text.Encoding.GetEncoding(932))
-          ' Split gets a String where a Char is expected, so it splits on the CR alone. Each
-          ' later entry keeps its leading LF, which the Replace calls below strip.
-          strErrLog = fs.ReadToEnd.Split(vbCrLf)
+          ' Splits on the LF, which ends a line written with CRLF or LF alone. An entry keeps
+          ' any CR before it, which the Replace calls below strip.
+          strErrLog = fs.ReadToEnd.Split(vbLf)
           fs.Close()
           fs = Nothing
           intLogLineNum = strErrLog.Length
