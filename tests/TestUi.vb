@@ -33,4 +33,16 @@ Friend Module TestUi
         Return seen
     End Function
 
+    ''' <summary>
+    ''' Waits until condition holds, at most timeoutMs; returns whether it held.
+    ''' </summary>
+    Friend Function WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal timeoutMs As Integer = 5000) As Boolean
+        Dim limit As Date = Now.AddMilliseconds(timeoutMs)
+        Do Until condition()
+            If Now > limit Then Return False
+            Threading.Thread.Sleep(50)
+        Loop
+        Return True
+    End Function
+
 End Module
