@@ -2,10 +2,12 @@ Public Class fenlario_api_ptr
     '-------------------------------------------------------------------------
     ' 用紙のIndexを取得
     '-------------------------------------------------------------------------
+    ' pPort goes as a plain ANSI pointer: Mono's marshalling of VB's by-reference Declare
+    ' strings throws on Nothing.
     Public Declare Function DeviceCapabilities Lib "winspool.drv" _
     Alias "DeviceCapabilitiesA" _
     (ByVal pDevice As String, _
-    ByVal pPort As String, _
+    <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPStr)> ByVal pPort As String, _
     ByVal fwCapability As Short, _
     <Runtime.InteropServices.Out()> ByVal pOutput() As Short, _
     ByVal pDevMode As IntPtr) As Integer
@@ -13,7 +15,7 @@ Public Class fenlario_api_ptr
     Public Declare Function DeviceCapabilitiesName Lib "winspool.drv" _
     Alias "DeviceCapabilitiesA" _
     (ByVal pDevice As String, _
-    ByVal pPort As String, _
+    <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPStr)> ByVal pPort As String, _
     ByVal fwCapability As Short, _
     <Runtime.InteropServices.Out()> ByVal pOutput(,) As Byte, _
     ByVal pDevMode As IntPtr) As Integer
@@ -21,7 +23,7 @@ Public Class fenlario_api_ptr
     Public Declare Function DeviceCapabilitiesSize Lib "winspool.drv" _
     Alias "DeviceCapabilitiesA" _
     (ByVal pDevice As String, _
-    ByVal pPort As String, _
+    <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPStr)> ByVal pPort As String, _
     ByVal fwCapability As Short, _
     <Runtime.InteropServices.Out()> ByVal pOutput(,) As Short, _
     ByVal pDevMode As IntPtr) As Integer

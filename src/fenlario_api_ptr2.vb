@@ -2,10 +2,12 @@ Public Class fenlario_api_ptr2
     '-------------------------------------------------------------------------
     ' プリンタ依存機能
     '-------------------------------------------------------------------------
+    ' Strings that may be Nothing go as plain ANSI pointers: Mono's marshalling of VB's
+    ' by-reference Declare strings throws on Nothing.
     Public Declare Function DeviceCapabilities Lib "winspool.drv" _
         Alias "DeviceCapabilitiesA" _
         (ByVal pDevice As String, _
-        ByVal pPort As String, _
+        <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPStr)> ByVal pPort As String, _
         ByVal fwCapability As Short, _
         <Runtime.InteropServices.Out()> ByVal pOutput() As Short, _
         ByVal pDevMode As IntPtr) As Integer
@@ -13,14 +15,14 @@ Public Class fenlario_api_ptr2
     Public Declare Function DeviceCapabilitiesName Lib "winspool.drv" _
         Alias "DeviceCapabilitiesA" _
         (ByVal pDevice As String, _
-        ByVal pPort As String, _
+        <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPStr)> ByVal pPort As String, _
         ByVal fwCapability As Short, _
         <Runtime.InteropServices.Out()> ByVal pOutput(,) As Byte, _
         ByVal pDevMode As IntPtr) As Integer
 
     Public Declare Sub MoveMemory Lib "kernel32.dll" _
         Alias "RtlMoveMemory" _
-        (ByVal Destination As String, _
+        (<Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPStr)> ByVal Destination As String, _
         <Runtime.InteropServices.Out()> ByVal Source As Byte, _
         ByVal Length As Long)
 
