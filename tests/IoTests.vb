@@ -38,6 +38,8 @@ Public Class IoTests
         Assert.Equal({"行3", "行4", "行5"}, File.ReadAllLines(F("log.txt"), sjis))
         pWriteLog(F("log.txt"), "時刻")
         Assert.Matches("^\d{4}/\d{2}/\d{2} - \d{2}:\d{2}:\d{2}  時刻$", File.ReadAllLines(F("log.txt"), sjis).Last)
+        pWriteLog(F("log.txt"), "素", False)
+        Assert.Equal("素", File.ReadAllLines(F("log.txt"), sjis).Last)
         pWriteLog("", "nothing")
         Assert.True(fblnWriteLog(F("w.txt"), "一", True))
         Assert.True(fblnWriteLog(F("w.txt"), "二"))
