@@ -46,6 +46,8 @@ Public Class LicenseTests
         Dim md5 As String = fenlario.fstrMd5File(manager, False)
         Assert.Equal(_lmResult.NotActivate, fenmActivation_lm(manager, "DEV1", 7, "ソフト", md5.ToUpper, 6, 1, 30, _lmResult_noRegist.Activate, False, False, False, False))
         Assert.Equal({"CMD=ACT&DEV_ID=DEV1&SW_ID=7&ITVL=6&TERM=30&TRIAL=1&NRO=1&LAUNCH=False&LOG=False&FB_ASW=False&ERR_MSG=False"}, Logged(1))
+        Assert.Equal(_lmResult.NotActivate, fenmActivation_lm(manager, "DEV1", 7, "ソフト", md5.ToLower))
+        Assert.Equal(Activation, Logged(2).Last)
         boxes = Answer(DialogResult.OK, Sub() Assert.Equal(_lmResult.NotActivate, fenmActivation_lm(Path.Combine(dir, "none.exe"), "DEV1", 7, "ソフト")))
         Assert.Equal("ソフト|認証に失敗しました。" & vbCrLf & vbCrLf & "LicenseManagerが存在しません。", Assert.Single(boxes))
     End Sub
