@@ -2,8 +2,8 @@ Public Class fenlario_api_ptr
     '-------------------------------------------------------------------------
     ' 用紙のIndexを取得
     '-------------------------------------------------------------------------
-    ' pPort goes as a plain ANSI pointer: Mono's marshalling of VB's by-reference Declare
-    ' strings throws on Nothing.
+    ' In the two declares that the functions call, pPort goes as a plain ANSI pointer: Mono's
+    ' marshalling of VB's by-reference Declare strings throws on Nothing.
     Public Declare Function DeviceCapabilities Lib "winspool.drv" _
     Alias "DeviceCapabilitiesA" _
     (ByVal pDevice As String, _
@@ -23,7 +23,7 @@ Public Class fenlario_api_ptr
     Public Declare Function DeviceCapabilitiesSize Lib "winspool.drv" _
     Alias "DeviceCapabilitiesA" _
     (ByVal pDevice As String, _
-    <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPStr)> ByVal pPort As String, _
+    ByVal pPort As String, _
     ByVal fwCapability As Short, _
     <Runtime.InteropServices.Out()> ByVal pOutput(,) As Short, _
     ByVal pDevMode As IntPtr) As Integer

@@ -47,8 +47,7 @@ Namespace Global.System.Data.OleDb
             Using cmd As SqliteCommand = sqlite.CreateCommand()
                 cmd.CommandText = "SELECT TABLE_NAME, TABLE_TYPE FROM (SELECT name AS TABLE_NAME, " &
                     "CASE WHEN name LIKE 'sqlite\_%' ESCAPE '\' THEN 'SYSTEM TABLE' ELSE 'TABLE' END AS TABLE_TYPE " &
-                    "FROM sqlite_master WHERE type = 'table') WHERE ? IS NULL OR TABLE_TYPE = ? ORDER BY TABLE_NAME"
-                cmd.Parameters.Add(New SqliteParameter With {.Value = tableType})
+                    "FROM sqlite_master WHERE type = 'table') WHERE TABLE_TYPE = COALESCE(?, TABLE_TYPE) ORDER BY TABLE_NAME"
                 cmd.Parameters.Add(New SqliteParameter With {.Value = tableType})
                 Dim table As New DataTable
                 Using reader As SqliteDataReader = cmd.ExecuteReader()
