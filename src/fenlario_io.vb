@@ -177,8 +177,8 @@ Public Class fenlario_io
 
       strWriteLine = strWriteLine & strMessage
 
-      ' Trimming happens only when appending to an existing file with a positive limit. Both
-      ' other paths open the file in append mode.
+      ' Trimming happens only when appending to an existing file with a positive limit. The
+      ' other path appends when blnAppend is True and starts the file afresh when it is False.
       If blnAppend AndAlso _
         intMaximunLineCount > 0 AndAlso _
         System.IO.File.Exists(strFilename) Then
@@ -220,7 +220,7 @@ Public Class fenlario_io
       Else
 
         Using sw As New System.IO.StreamWriter(strFilename, _
-            True, enc)
+            blnAppend, enc)
           sw.WriteLine(strWriteLine)
         End Using
 

@@ -40,6 +40,8 @@ Public Class IoTests
         Assert.Matches("^\d{4}/\d{2}/\d{2} - \d{2}:\d{2}:\d{2}  時刻$", File.ReadAllLines(F("log.txt"), sjis).Last)
         pWriteLog(F("log.txt"), "素", False)
         Assert.Equal("素", File.ReadAllLines(F("log.txt"), sjis).Last)
+        pWriteLog(F("log.txt"), "新", False, False, False)
+        Assert.Equal({"新"}, File.ReadAllLines(F("log.txt"), sjis))
         pWriteLog("", "nothing")
         Assert.True(fblnWriteLog(F("w.txt"), "一", True))
         Assert.True(fblnWriteLog(F("w.txt"), "二"))
