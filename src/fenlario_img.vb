@@ -799,15 +799,18 @@ Public Class fenlario_img
         Runtime.InteropServices.Marshal.Copy(dBmpScan0, dBmpBuf, 0, dStrideBytes)
 
         Dim c As Color
-        For i As Integer = 0 To sBmpBuf.Length - 3 Step 3
-            ' Bytes are read as B, G, R, the memory order GDI+ uses, three per pixel, and output
-            ' byte i / 3 receives the result.
-            c = Color.FromArgb(sBmpBuf(i + 2), _
-                               sBmpBuf(i + 1), _
-                               sBmpBuf(i + 0))
-            ' The weights 0.299, 0.587 and 0.114 sum to 1, so the result stays within 0 to 255 and
-            ' Min only guards rounding. Example: pure red gives 76.245, stored as 76.
-            dBmpBuf(CInt(i / 3)) = CByte(Math.Min(c.R * 0.299 + c.G * 0.587 + c.B * 0.114, 255))
+        For y As Integer = 0 To sBmp.Height - 1
+            For x As Integer = 0 To sBmp.Width - 1
+                ' Bytes are read as B, G, R, the memory order GDI+ uses, from pixel (x, y) at
+                ' y * Stride + x * 3, and its result goes to y * the result's Stride + x.
+                Dim i As Integer = y * sBmpLockObj.Stride + x * 3
+                c = Color.FromArgb(sBmpBuf(i + 2), _
+                                   sBmpBuf(i + 1), _
+                                   sBmpBuf(i + 0))
+                ' The weights 0.299, 0.587 and 0.114 sum to 1, so the result stays within 0 to 255 and
+                ' Min only guards rounding. Example: pure red gives 76.245, stored as 76.
+                dBmpBuf(y * dBmpLockObj.Stride + x) = CByte(Math.Min(c.R * 0.299 + c.G * 0.587 + c.B * 0.114, 255))
+            Next
         Next
 
         Runtime.InteropServices.Marshal.Copy(sBmpBuf, 0, sBmpScan0, sStrideBytes)
