@@ -42,6 +42,9 @@ Public Class MailParseTests
         Dim noDate As String = Header.Replace("Date:", "X-Date:")
         Assert.Equal(CStr(New Date(2026, 12, 15, 1, 20, 30)), fstrGetValueFromMailHeader(noDate, _MailHeaderItem.Date))
         Assert.Equal("1900/01/01 00:00:00", fstrGetValueFromMailHeader("Subject: x", _MailHeaderItem.ReceivedDate))
+        Dim folded As String = "Received: by mx.example.jp (Postfix) with SMTP id 4F2A1;" & vbCrLf &
+            "        Tue, 15 Dec 2026 16:20:30 +0900 (JST)" & vbCrLf & "Subject: x"
+        Assert.Equal(CStr(New Date(2026, 12, 15, 7, 20, 30)), fstrGetValueFromMailHeader(folded, _MailHeaderItem.ReceivedDate))
         Assert.Equal({"To: Hanako <hanako@example.jp>, Jiro <jiro@example.jp>"}, fstrGetValueFromMailHeader(Header, "to", False))
         Assert.Equal({"cc@example.jp"}, fstrGetValueFromMailHeader(Header, "Cc:", True))
         Assert.Equal(7, fstrGetValueFromMailHeader(Header, Nothing, False).Length)

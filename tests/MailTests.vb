@@ -74,9 +74,9 @@ Public Class PopTests
         Me.server = server
     End Sub
 
-    Private Shared Function Message(ByVal subject As String, ByVal body As String) As String
+    Private Shared Function Message(ByVal subject As String, ByVal body As String, Optional ByVal folded As Boolean = False) As String
         Dim now As String = Date.UtcNow.AddHours(-1).ToString("ddd, dd MMM yyyy HH:mm:ss +0000", Globalization.CultureInfo.InvariantCulture)
-        Return "Received: from sender.example by 127.0.0.1; " & now & vbLf &
+        Return "Received: from sender.example by 127.0.0.1;" & If(folded, vbLf & "        ", " ") & now & vbLf &
                "From: Taro <taro@example.jp>" & vbLf & "To: hanako@example.jp" & vbLf &
                "Subject: " & subject & vbLf & "Date: " & now & vbLf & vbLf & body & vbLf
     End Function
@@ -100,7 +100,7 @@ Public Class PopTests
     Public Sub ReceivingKeepsHistoryAndDeletesOnTheServer()
         Dim japanese As String = "=?ISO-2022-JP?B?" & Convert.ToBase64String(Encoding.GetEncoding(50220).GetBytes("お知らせ")) & "?="
         server.Deliver(Message(japanese, "first"))
-        server.Deliver(Message("second", "body"))
+        server.Deliver(Message("second", "body", True))
         server.Deliver(Message("too big", New String("x"c, 5000)))
         Dim history As String = "", deleteItem As String = ""
         Dim mails = Receive(True, history, deleteItem)
