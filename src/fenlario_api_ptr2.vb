@@ -2,7 +2,7 @@ Public Class fenlario_api_ptr2
     '-------------------------------------------------------------------------
     ' プリンタ依存機能
     '-------------------------------------------------------------------------
-    ' Strings that may be Nothing go as plain ANSI pointers: Mono's marshalling of VB's
+    ' pPort, which may be Nothing, goes as a plain ANSI pointer: Mono's marshalling of VB's
     ' by-reference Declare strings throws on Nothing.
     Public Declare Function DeviceCapabilities Lib "winspool.drv" _
         Alias "DeviceCapabilitiesA" _
@@ -20,10 +20,12 @@ Public Class fenlario_api_ptr2
         <Runtime.InteropServices.Out()> ByVal pOutput(,) As Byte, _
         ByVal pDevMode As IntPtr) As Integer
 
+    ' MoveMemory copies between byte buffers: Mono reads a string copied back from native memory
+    ' as UTF-8, which a Shift_JIS paper name is not, so the name is decoded from code page 932.
     Public Declare Sub MoveMemory Lib "kernel32.dll" _
         Alias "RtlMoveMemory" _
-        (<Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPStr)> ByVal Destination As String, _
-        <Runtime.InteropServices.Out()> ByVal Source As Byte, _
+        (ByRef Destination As Byte, _
+        ByRef Source As Byte, _
         ByVal Length As Long)
 
     Public Const DC_PAPERS As Integer = 2
@@ -44,7 +46,8 @@ Public Class fenlario_api_ptr2
             Nothing, IntPtr.Zero)
         If lngrc < 1 Then Exit Sub
 
-        Dim PPN(64, lngrc - 1) As Byte
+        Dim PPN(lngrc - 1, 63) As Byte
+        Dim PPNB(23) As Byte
         Dim ps(lngrc - 1) As Short
         sPort = Nothing
         DeviceCapabilities(strPrinterName, sPort, DC_PAPERS, ps, IntPtr.Zero)
@@ -55,7 +58,8 @@ Public Class fenlario_api_ptr2
 
         For lngCntA = 0 To lngrc - 1
             MsgBox(ps(lngCntA))
-            MoveMemory(strPA, PPN(0, lngCntA), 24)
+            MoveMemory(PPNB(0), PPN(lngCntA, 0), 24)
+            strPA = System.Text.Encoding.GetEncoding(932).GetString(PPNB).TrimEnd(vbNullChar)
             MsgBox(strPA)
         Next
     End Sub

@@ -47,11 +47,8 @@ int DeviceCapabilitiesA(const char *pDevice, const char *pPort, unsigned short f
     return -1;
 }
 
-/* The caller's Destination is a string passed by value, so nothing could come back to it:
-   nothing is copied. */
-void RtlMoveMemory(const char *Destination, unsigned char Source, long long Length)
+/* Copies Length bytes from Source to Destination; the two may overlap. */
+void RtlMoveMemory(void *Destination, const void *Source, long long Length)
 {
-    (void)Destination;
-    (void)Source;
-    (void)Length;
+    memmove(Destination, Source, (size_t)Length);
 }

@@ -14,11 +14,10 @@ Public Class PrinterTests
     End Sub
 
     <Fact>
-    Public Sub PaperBinBoxesShowEachKind()
+    Public Sub PaperBinBoxesShowEachKindAndName()
         Dim texts = Answer(DialogResult.OK, Sub() Call New fenlario_api_ptr2().SetPaperBinComboBox(Printer)) _
             .Select(Function(box) box.Substring(box.IndexOf("|"c) + 1))
-        ' The name boxes stay empty: the name can't come back through a string passed by value.
-        Assert.Equal({"1", "", "9", "", "13", "", "43", ""}, texts)
+        Assert.Equal({"1", "Letter", "9", "A4", "13", "B5 (JIS)", "43", "はがき"}, texts)
         Assert.Empty(Answer(DialogResult.OK, Sub() Call New fenlario_api_ptr2().SetPaperBinComboBox("No Such Printer")))
     End Sub
 
