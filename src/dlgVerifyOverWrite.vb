@@ -9,6 +9,7 @@ Public Class dlgVerifyOverWrite
     Private blnNewCreateTime As Boolean '上書き条件・作成日時が新しい場合（オプション）
     Private blnNewLastWriteTime As Boolean '上書き条件・更新日時が新しい場合（オプション）
     Private blnShowOption As Boolean
+    Private sngScale As Single = 1 'フォームの拡大率（高さ）
 
     ''' <summary>
     ''' This is false only when the box was ticked and the dialog was closed with Yes or No.
@@ -266,6 +267,12 @@ Public Class dlgVerifyOverWrite
         blnNotSameHash = chkHash.Checked
     End Sub
 
+    ' Keeps the form's scaling for its font, so the heights that pShowOption sets follow it.
+    Protected Overrides Sub ScaleControl(ByVal factor As SizeF, ByVal specified As BoundsSpecified)
+        sngScale *= factor.Height
+        MyBase.ScaleControl(factor, specified)
+    End Sub
+
     '/// <summary>
     '/// オプション欄の表示・非表示
     '/// </summary>
@@ -275,7 +282,7 @@ Public Class dlgVerifyOverWrite
 
         If blnShow Then
             '高さ変更　460
-            Me.Height = 460
+            Me.Height = CInt(460 * sngScale)
             'ボタンの画像切り替え
             btnOption.ImageIndex = 0
             '有効状態
@@ -298,18 +305,19 @@ Public Class dlgVerifyOverWrite
                         chkHash.Checked = False
 
                         '高さ変更
-                        Me.Height = 360
+                        Me.Height = CInt(360 * sngScale)
                         'ボタンの画像切り替え
                         btnOption.ImageIndex = 1
                         '無効状態
                         pnlOption.Enabled = False
                     Case Windows.Forms.DialogResult.Cancel
-                        '何もしない
+                        ' The options stay shown, so the flag that btnOption_Click flipped is set back.
+                        blnShowOption = True
                 End Select
 
             Else
                 '高さ変更
-                Me.Height = 360
+                Me.Height = CInt(360 * sngScale)
                 'ボタンの画像切り替え
                 btnOption.ImageIndex = 1
                 '無効状態

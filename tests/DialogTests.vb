@@ -123,6 +123,12 @@ Public Class DialogTests
                              Assert.True(d.chkCreateTime.Checked)
                              Assert.True(d.pnlOption.Enabled)
                              Assert.Equal(0, d.btnOption.ImageIndex)
+                             ' Every condition box lies above the buttons' panel, in the client area.
+                             For Each chk As CheckBox In {d.chkCreateTime, d.chkLastWrite, d.chkHash}
+                                 Dim box As Rectangle = d.RectangleToClient(chk.RectangleToScreen(chk.ClientRectangle))
+                                 Assert.True(box.Top >= 0 AndAlso box.Bottom <= d.pnlBottom.Top, chk.Text & " " & box.ToString)
+                             Next
+                             Assert.Equal(d.ClientSize.Height, d.pnlBottom.Bottom)
                              d.chkHash.Checked = False
                              d.chkLastWrite.Checked = True
                              ' Cancel keeps the options shown and the conditions ticked.
@@ -130,6 +136,9 @@ Public Class DialogTests
                                           Assert.Single(Answer(DialogResult.Cancel, Sub() d.btnOption.PerformClick())))
                              Assert.True(d.pnlOption.Enabled)
                              Assert.True(d.chkCreateTime.Checked)
+                             Assert.True(d.ShowOption)
+                             Assert.Single(Answer(DialogResult.Cancel, Sub() d.btnOption.PerformClick()))
+                             Assert.True(d.ShowOption)
                              d.btnNo.PerformClick()
                          End Sub)
         Assert.True(dlg.RewriteNewCreateTime)
