@@ -185,7 +185,7 @@ Public Class fenlario
     Public Shared Function fdatCDate(ByVal text As String) As Date
         Dim mch As Match = Regex.Match(text, _
             "^\s*(?:[A-Za-z]+,\s*)?(?<d>\d{1,2})\s+(?<m>[A-Za-z]{3})\s+(?<y>\d{2,4})\s+" _
-            & "(?<h>\d{1,2}):(?<n>\d{2})(?::(?<s>\d{2}))?\s*(?<z>[+-]\d{4}|[A-Za-z]+)?\s*(?:\(.*\))?")
+            & "(?<h>\d{1,2}):(?<n>\d{2})(?::(?<s>\d{2}))?\s*(?<z>[+-]\d{4}|[A-Za-z]+)?")
         Dim strMonths() As String = {"JAN", "FEB", "MAR", "APR", "MAY", "JUN", "JUL", "AUG", "SEP", "OCT", "NOV", "DEC"}
         Dim intMonth As Integer = Array.IndexOf(strMonths, mch.Groups("m").Value.ToUpper) + 1
         If Not mch.Success OrElse intMonth = 0 Then
