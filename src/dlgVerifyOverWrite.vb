@@ -95,8 +95,10 @@ Public Class dlgVerifyOverWrite
         'アイコンの設定
         objIcon = System.Drawing.Icon.ExtractAssociatedIcon(strFromFile)
         pbxIconFrom.Image = objIcon.ToBitmap
+        objIcon.Dispose()
         objIcon = System.Drawing.Icon.ExtractAssociatedIcon(strToFile)
         pbxIconTo.Image = objIcon.ToBitmap
+        objIcon.Dispose()
 
         'インスタンス生成
         fiFrom = New System.IO.FileInfo(strFromFile)
