@@ -45,8 +45,10 @@ Public Class fenlario_dxf
 
         End Using
 
-        ' Overwrites any earlier output (append is False) and writes Shift-JIS like the input.
-        Using sw As New System.IO.StreamWriter("d:\test_output_dxf-data.csv", False, System.Text.Encoding.GetEncoding(932))
+        ' Overwrites any earlier output (append is False) and writes Shift-JIS like the input. The
+        ' same CSV text is returned.
+        Dim sbCsv As New System.Text.StringBuilder
+        Using sw As New System.IO.StreamWriter(IO.Path.Combine(IO.Path.GetTempPath, "test_output_dxf-data.csv"), False, System.Text.Encoding.GetEncoding(932))
             Dim i As Integer
             ' intEntitiesNum is the last used column, so the loop is inclusive. With no ENTITIES
             ' section it stays 0 and one empty row is written.
@@ -54,9 +56,11 @@ Public Class fenlario_dxf
                 ' Row 1 is the entity type, row 2 the layer, and rows 3-5 the start or centre X,
                 ' Y, Z. For LINE, rows 6-8 hold the end X, Y, Z; for CIRCLE, row 6 holds the
                 ' radius.
-                sw.WriteLine(strDxfEntities(1, i) & "," & strDxfEntities(2, i) & "," & strDxfEntities(3, i) & "," & strDxfEntities(4, i) & "," & strDxfEntities(5, i) & "," & strDxfEntities(6, i) & "," & strDxfEntities(7, i) & "," & strDxfEntities(8, i) & ",")
+                sbCsv.AppendLine(strDxfEntities(1, i) & "," & strDxfEntities(2, i) & "," & strDxfEntities(3, i) & "," & strDxfEntities(4, i) & "," & strDxfEntities(5, i) & "," & strDxfEntities(6, i) & "," & strDxfEntities(7, i) & "," & strDxfEntities(8, i) & ",")
             Next
+            sw.Write(sbCsv.ToString)
         End Using
+        Return sbCsv.ToString
 
     End Function
 
@@ -111,11 +115,11 @@ Public Class fenlario_dxf
                         strWork = sr.ReadLine.Trim : intReadLineNum += 1
                         Select Case strWork
                             Case "5"
-                                strWork = sr.ReadLine : intReadLineNum += 1
+                                strName = sr.ReadLine : intReadLineNum += 1
                             Case "330"
-                                strWork = sr.ReadLine : intReadLineNum += 1
+                                strName = sr.ReadLine : intReadLineNum += 1
                             Case "100"
-                                strWork = sr.ReadLine : intReadLineNum += 1
+                                strName = sr.ReadLine : intReadLineNum += 1
                             Case "8"
                                 strEntities(2, intEntityRecordNum) = sr.ReadLine : intReadLineNum += 1
                             Case "10"
@@ -137,8 +141,9 @@ Public Class fenlario_dxf
 
                             Case Else
                                 ' Unknown codes still consume their value line so that codes and
-                                ' values stay paired.
-                                strWork = sr.ReadLine : intReadLineNum += 1
+                                ' values stay paired; a skipped value goes to strName, so a value of
+                                ' 0 is not taken for the end of the entity.
+                                strName = sr.ReadLine : intReadLineNum += 1
 
                         End Select
                     Loop While strWork <> "0"
@@ -156,11 +161,11 @@ Public Class fenlario_dxf
                         strWork = sr.ReadLine.Trim : intReadLineNum += 1
                         Select Case strWork
                             Case "5"
-                                strWork = sr.ReadLine : intReadLineNum += 1
+                                strName = sr.ReadLine : intReadLineNum += 1
                             Case "330"
-                                strWork = sr.ReadLine : intReadLineNum += 1
+                                strName = sr.ReadLine : intReadLineNum += 1
                             Case "100"
-                                strWork = sr.ReadLine : intReadLineNum += 1
+                                strName = sr.ReadLine : intReadLineNum += 1
                             Case "8"
                                 strEntities(2, intEntityRecordNum) = sr.ReadLine : intReadLineNum += 1
                             Case "10"
@@ -174,7 +179,7 @@ Public Class fenlario_dxf
                             Case "0"
 
                             Case Else
-                                strWork = sr.ReadLine : intReadLineNum += 1
+                                strName = sr.ReadLine : intReadLineNum += 1
 
                         End Select
                     Loop While strWork <> "0"
@@ -186,6 +191,14 @@ Public Class fenlario_dxf
                 Case Else
                     strEntities(1, intEntityRecordNum) = Nothing
                     intEntityRecordNum -= 1
+                    ' Any other entity's code/value pairs are skipped up to the 0 before the next
+                    ' entity; the 0 that opens the section and ENDSEC are lines of their own.
+                    If strWork <> "0" AndAlso strWork.ToUpper <> "ENDSEC" Then
+                        Do
+                            strWork = sr.ReadLine.Trim : intReadLineNum += 1
+                            If strWork <> "0" Then strName = sr.ReadLine : intReadLineNum += 1
+                        Loop While strWork <> "0"
+                    End If
 
             End Select
 
