@@ -520,8 +520,9 @@ Public Class fenlario_img
         ' err_contained and err_permitted are fractions (0 to 1) of pixels per row or column whose
         ' similarity to col is below ratio. The scan stops at the first line whose fraction
         ' exceeds err_contained, then walks back to the nearest earlier line whose fraction is at
-        ' most err_permitted and trims up to and including it. The passed bitmap is disposed on
-        ' every path.
+        ' most err_permitted and trims up to and including it. With no line over err_contained,
+        ' the walk starts before the first line over err_permitted, or at the last line when there
+        ' is none. The passed bitmap is disposed unless it is returned itself.
         Dim h As Integer = bmp.Height
         Dim w_t, w_b, w_l, w_r As Integer
         Dim tmpcol As Color
@@ -544,7 +545,7 @@ Public Class fenlario_img
                 Dim colratio(h - 1) As Double
                 Dim avecolratio(h - 1) As Double
                 Dim cntr As Long
-                Dim i_target As Integer
+                Dim i_target As Integer = h - 1
                 For j As Integer = 0 To h - 1
                     For i As Integer = 0 To w - 1
                         cntr += 1
@@ -560,6 +561,7 @@ Public Class fenlario_img
                     colratio(j) = sumc(j) / w
                     sum += sumsum(j)
                     avecolratio(j) = sum / cntr
+                    If colratio(j) > err_permitted AndAlso i_target = h - 1 Then i_target = j - 1
                     If colratio(j) > err_contained Then
                         ' If the very first row already exceeds err_contained, i_target becomes
                         ' -1, the walk-back loop does not run and nothing is trimmed from this
@@ -584,7 +586,7 @@ Public Class fenlario_img
                 Dim colratio(h - 1) As Double
                 Dim avecolratio(h - 1) As Double
                 Dim cntr As Long
-                Dim i_target As Integer
+                Dim i_target As Integer = h - 1
                 For j As Integer = 0 To h - 1
                     For i As Integer = 0 To w - 1
                         cntr += 1
@@ -600,6 +602,7 @@ Public Class fenlario_img
                     colratio(j) = sumc(j) / w
                     sum += sumsum(j)
                     avecolratio(j) = sum / cntr
+                    If colratio(j) > err_permitted AndAlso i_target = h - 1 Then i_target = j - 1
                     If colratio(j) > err_contained Then
                         i_target = j - 1
                         Exit For
@@ -618,7 +621,7 @@ Public Class fenlario_img
                 Dim colratio(w - 1) As Double
                 Dim avecolratio(w - 1) As Double
                 Dim cntr As Long
-                Dim i_target As Integer
+                Dim i_target As Integer = w - 1
                 For i As Integer = 0 To w - 1
                     For j As Integer = 0 To h - 1
                         cntr += 1
@@ -632,6 +635,7 @@ Public Class fenlario_img
                     colratio(i) = sumc(i) / h
                     sum += sumsum(i)
                     avecolratio(i) = sum / cntr
+                    If colratio(i) > err_permitted AndAlso i_target = w - 1 Then i_target = i - 1
                     If colratio(i) > err_contained Then
                         i_target = i - 1
                         Exit For
@@ -650,7 +654,7 @@ Public Class fenlario_img
                 Dim colratio(w - 1) As Double
                 Dim avecolratio(w - 1) As Double
                 Dim cntr As Long
-                Dim i_target As Integer
+                Dim i_target As Integer = w - 1
                 For i As Integer = 0 To w - 1
                     For j As Integer = 0 To h - 1
                         cntr += 1
@@ -666,6 +670,7 @@ Public Class fenlario_img
                     colratio(i) = sumc(i) / h
                     sum += sumsum(i)
                     avecolratio(i) = sum / cntr
+                    If colratio(i) > err_permitted AndAlso i_target = w - 1 Then i_target = i - 1
                     If colratio(i) > err_contained Then
                         i_target = i - 1
                         Exit For
@@ -679,7 +684,7 @@ Public Class fenlario_img
                 Next
         End Select
         Dim bmpNew As Bitmap = fenlario_img.fbmpTrimBmp(bmp, w_t, w_b, w_l, w_r)
-        bmp.Dispose()
+        If bmpNew IsNot bmp Then bmp.Dispose()
         Return (bmpNew)
     End Function
 
@@ -802,8 +807,9 @@ Public Class fenlario_img
         For y As Integer = 0 To sBmp.Height - 1
             For x As Integer = 0 To sBmp.Width - 1
                 ' Bytes are read as B, G, R, the memory order GDI+ uses, from pixel (x, y) at
-                ' y * Stride + x * 3, and its result goes to y * the result's Stride + x.
-                Dim i As Integer = y * sBmpLockObj.Stride + x * 3
+                ' y * Stride + x * the bytes per pixel (3 for 24bpp, 4 for 32bpp), and its result
+                ' goes to y * the result's Stride + x.
+                Dim i As Integer = y * sBmpLockObj.Stride + x * (Image.GetPixelFormatSize(sBmp.PixelFormat) \ 8)
                 c = Color.FromArgb(sBmpBuf(i + 2), _
                                    sBmpBuf(i + 1), _
                                    sBmpBuf(i + 0))
@@ -867,6 +873,7 @@ Public Class fenlario_img
 
         'リソースを解放する
         g.Dispose()
+        iga.Dispose()
         ' The result is a new 32bppArgb bitmap of the same size with equal R, G and B; bmp is not
         ' disposed.
         Return img
@@ -970,8 +977,8 @@ Public Class fenlario_img
         gr1.Dispose()
         gr2.Dispose()
 
-        bmptmp1.Save(("d:\bmp1s.bmp"))  'ファイルに保存（テスト用）
-        bmptmp2.Save(("d:\bmp2s.bmp"))
+        bmptmp1.Save(IO.Path.Combine(IO.Path.GetTempPath, "bmp1s.bmp"))  'ファイルに保存（テスト用）
+        bmptmp2.Save(IO.Path.Combine(IO.Path.GetTempPath, "bmp2s.bmp"))
 
         '1つ目のループは横方向の座標。左から右（0～width-1）
         '2つ目のループは縦方向の座標。上から下（0～height-1）
@@ -991,6 +998,8 @@ Public Class fenlario_img
             Next
             If fblnCompareBmp = False Then Exit For '不一致なら
         Next
+        bmptmp1.Dispose()
+        bmptmp2.Dispose()
         Return fblnCompareBmp
     End Function
 #End Region

@@ -86,6 +86,14 @@ Public Class ImgTests
         Assert.Equal(Color.Black.ToArgb, Px(top, 0, 0))
         Dim all = fbmpTrimBmp(top, _ImageSide.All, Color.White, 0.9F, 0.2F, 0.05F)
         Assert.Equal(New Size(5, 4), all.Size)
+        ' With no line over 0.2, the margin ends at the first line over 0.05 (row 3 of 8).
+        Dim sparse = Solid(10, 8, Color.White)
+        For y As Integer = 3 To 5
+            sparse.SetPixel(y, y, Color.Black)
+        Next
+        Assert.Equal(New Size(10, 5), fbmpTrimBmp(sparse, _ImageSide.Top, Color.White, 0.9F, 0.2F, 0.05F).Size)
+        ' A picture of margin alone comes back whole.
+        Assert.Equal(New Size(4, 4), fbmpTrimBmp(Solid(4, 4, Color.White), _ImageSide.Top, Color.White, 0.9F, 0.2F, 0.05F).Size)
     End Sub
 
     <Fact>
@@ -123,6 +131,10 @@ Public Class ImgTests
         Assert.InRange(CInt(red.R), 75, 77)
         Assert.Equal(red.R, red.G)
         Assert.Equal(red.R, red.B)
+        ' A 32bpp source has four bytes a pixel.
+        Dim argb As New Bitmap(3, 1, Imaging.PixelFormat.Format32bppArgb)
+        argb.SetPixel(2, 0, Color.Red)
+        Assert.Equal(76, fbmpGrayScale(argb).GetPixel(2, 0).R)
     End Sub
 
     <Fact>
@@ -138,7 +150,6 @@ Public Class ImgTests
 
     <Fact>
     Public Sub CompareBmpLooksOnlyAtTheRegion()
-        Directory.CreateDirectory("d:")
         Dim a = Framed(), b = Framed()
         b.SetPixel(9, 7, Color.Red)
         Assert.True(fblnCompareBmp(a, b, 2, 3, 3, 4))
