@@ -82,7 +82,7 @@ Public Class fenlario_mail
         Integer.Parse(strResponseData.Split(" ")(1))
 
       pSendData(stream, "LIST" + vbCrLf)
-      strResponseData = fstrReceiveData(stream)
+      strResponseData = fstrReceiveData(stream, True)
       '受信データはすでにデリート（DELE）を実行している場合、
       'OKが返される。
       If strResponseData.TrimEnd().EndsWith("OK") Then
@@ -175,6 +175,8 @@ Public Class fenlario_mail
       strResponseData = fstrReceiveData(stream)
 
     Catch ex As Exception
+      '途中で終わった場合は、以前の履歴も残す
+      strPastItem = strPastItem & strMailHistory
       strErrorMessage = "Mail Received Error" + vbCrLf + ex.Message
       If blnErrorInPassword Then
         strErrorMessage = "Mail Received Error" + vbCrLf + _
@@ -294,7 +296,7 @@ Public Class fenlario_mail
       '?媊J段落を除く曖昧 （できるだけ短い）に一致 
       '*	前の文字列の0回以上の繰り返し 
       '(?<name>)	名前付き後方参照	正規表現の一致の名前付き後方参照 
-      reg = New Regex("^.*?--" + boundary + "\r\n(?:(?<multipart>.*?)--" + boundary + "-*\r\n)+.*?$", RegexOptions.Singleline)
+      reg = New Regex("^.*?--" + Regex.Escape(boundary) + "\r\n(?:(?<multipart>.*?)--" + Regex.Escape(boundary) + "-*\r\n)+.*?$", RegexOptions.Singleline)
       mch = reg.Match(strMessage)
       Dim lngLoop As Integer
       For lngLoop = 0 To mch.Groups("multipart").Captures.Count - 1
@@ -396,6 +398,9 @@ Public Class fenlario_mail
               strResult = strResult + strCapture + ","
             End If
           Next
+        ElseIf strAddresses.Contains("@") Then
+          '<>のないアドレスはそのまま
+          strResult = strAddresses.Replace(" ", "")
         End If
         If strResult.EndsWith(",") Then
           strResult = Mid(strResult, 1, strResult.Length - 1)
@@ -474,6 +479,9 @@ Public Class fenlario_mail
         If lngError = 1000000 Then
           Throw New System.ApplicationException("Received Error")
         End If
+      ElseIf receivedSize = 0 Then
+        'サーバーが応答の途中で接続を閉じた
+        Throw New System.ApplicationException("Received Error")
       Else
         lngError = 0
       End If
@@ -599,9 +607,16 @@ Public Class fenlario_mail
         encodedtext = ""
       Else
         strResult += mch.Groups("preascii").Value
-        If mch.Groups("encoding").Value = "B" Then
+        If mch.Groups("encoding").Value.ToUpper = "B" OrElse mch.Groups("encoding").Value.ToUpper = "Q" Then
           Dim arrchBodyText As Char() = mch.Groups("encodedtext").Value.ToCharArray
-          Dim byteBodyText As Byte() = Convert.FromBase64CharArray(arrchBodyText, 0, arrchBodyText.Length)
+          Dim byteBodyText As Byte()
+          If mch.Groups("encoding").Value.ToUpper = "B" Then
+            byteBodyText = Convert.FromBase64CharArray(arrchBodyText, 0, arrchBodyText.Length)
+          Else
+            'Q: "_" は空白、"=XX" は16進のバイト
+            byteBodyText = Encoding.GetEncoding(28591).GetBytes(Regex.Replace(mch.Groups("encodedtext").Value.Replace("_", " "), _
+                "=([0-9A-Fa-f]{2})", Function(m As Match) ChrW(Convert.ToInt32(m.Groups(1).Value, 16))))
+          End If
           Dim strBodyText As String = System.Text.Encoding.GetEncoding(mch.Groups("charset").Value).GetString(byteBodyText)
           If strResult.Length > 0 AndAlso Right(strResult, 1) = " " Then
             strResult = Mid(strResult, 1, strResult.Length - 1)

@@ -32,8 +32,8 @@ Public Class MailParseTests
     Public Sub HeaderValuesAreReadByItem()
         Assert.Equal("taro@example.jp", fstrGetValueFromMailHeader(Header, _MailHeaderItem.From))
         Assert.Equal("hanako@example.jp,jiro@example.jp", fstrGetValueFromMailHeader(Header, _MailHeaderItem.To))
-        ' Only addresses in angle brackets are taken.
-        Assert.Equal("", fstrGetValueFromMailHeader(Header, _MailHeaderItem.Cc))
+        ' A bare address, without angle brackets, is taken as it stands.
+        Assert.Equal("cc@example.jp", fstrGetValueFromMailHeader(Header, _MailHeaderItem.Cc))
         Assert.Equal("Re:お知らせ", fstrGetValueFromMailHeader(Header, _MailHeaderItem.Subject))
         Assert.Equal(CStr(New Date(2026, 12, 14, 23, 0, 0)), fstrGetValueFromMailHeader(Header, _MailHeaderItem.Date))
         Assert.Equal(CStr(New Date(2026, 12, 15, 1, 20, 30)), fstrGetValueFromMailHeader(Header, _MailHeaderItem.ReceivedDate))
@@ -64,7 +64,7 @@ Public Class MailParseTests
         Assert.Equal("太郎 様", fstrDecode("=?UTF-8?B?5aSq6YOO?= 様"))
         Assert.Equal("件名:お知らせ", fstrDecode("件名: =?ISO-2022-JP?B?GyRCJCpDTiRpJDsbKEI=?="))
         Assert.Equal("plain text", fstrDecode("plain text"))
-        Assert.Equal("=?UTF-8?Q?a=20b?=", fstrDecode("=?UTF-8?Q?a=20b?="))
+        Assert.Equal("a b", fstrDecode("=?UTF-8?Q?a=20b?="))
     End Sub
 
     <Fact>

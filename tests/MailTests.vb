@@ -133,3 +133,64 @@ Public Class PopTests
     End Sub
 
 End Class
+
+''' <summary>
+''' POP3 sessions against a server of the test's own on 127.0.0.1, for replies that Dovecot does not send.
+''' </summary>
+Public Class PopSessionTests
+
+    ''' <summary>Serves one connection with the given session; returns the port.</summary>
+    Private Shared Function Serve(ByVal session As Action(Of NetworkStream, StreamReader)) As Integer
+        Dim listener As New TcpListener(IPAddress.Loopback, 0)
+        listener.Start()
+        Task.Run(Sub()
+                     Using client As TcpClient = listener.AcceptTcpClient()
+                         session(client.GetStream(), New StreamReader(client.GetStream(), Encoding.ASCII))
+                     End Using
+                     listener.Stop()
+                 End Sub)
+        Return CType(listener.LocalEndpoint, IPEndPoint).Port
+    End Function
+
+    Private Shared Sub Send(ByVal stream As NetworkStream, ByVal text As String)
+        stream.Write(Encoding.ASCII.GetBytes(text), 0, text.Length)
+    End Sub
+
+    <Fact>
+    Public Sub AListThatComesInPartsIsReadWhole()
+        Dim mail As String = "From: <taro@example.jp>" & vbCrLf & "Subject: parts" & vbCrLf & vbCrLf & "body" & vbCrLf
+        Dim port As Integer = Serve(Sub(stream, reader)
+                                        Send(stream, "+OK ready" & vbCrLf)
+                                        Do
+                                            Select Case reader.ReadLine().Split(" "c)(0)
+                                                Case "STAT" : Send(stream, "+OK 1 " & mail.Length & vbCrLf)
+                                                Case "LIST"
+                                                    Send(stream, "+OK 1 messages:" & vbCrLf)
+                                                    Threading.Thread.Sleep(300)
+                                                    Send(stream, "1 " & mail.Length & vbCrLf & "." & vbCrLf)
+                                                Case "RETR" : Send(stream, "+OK" & vbCrLf & mail & "." & vbCrLf)
+                                                Case "QUIT" : Send(stream, "+OK" & vbCrLf) : Exit Do
+                                                Case Else : Send(stream, "+OK" & vbCrLf)
+                                            End Select
+                                        Loop
+                                    End Sub)
+        Dim errorMessage As String = ""
+        Dim mails = falstReceivePopMail("127.0.0.1", port, "user", "secret", True, 30, 4000, 5000, "", "", errorMessage)
+        Assert.Equal("", errorMessage)
+        Assert.Contains("Subject: parts", CStr(Assert.Single(mails)))
+    End Sub
+
+    <Fact>
+    Public Sub AServerThatClosesMidLineEndsTheSessionAndKeepsTheHistory()
+        Dim port As Integer = Serve(Sub(stream, reader) Send(stream, "+OK"))
+        Dim history As String = "a,b,", deleteItem As String = "B", errorMessage As String = ""
+        Dim receiving = Task.Run(Function() falstReceivePopMail("127.0.0.1", port, "user", "secret", True, 30, 4000, 5000,
+                                                                history, deleteItem, errorMessage))
+        Assert.True(receiving.Wait(10000), "receiving did not end")
+        Assert.Empty(receiving.Result)
+        Assert.Equal("Mail Received Error" & vbCrLf & "Received Error", errorMessage)
+        Assert.Equal("a,b,", history)
+        Assert.Equal("b,", deleteItem)
+    End Sub
+
+End Class
