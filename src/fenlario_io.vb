@@ -557,11 +557,13 @@ Public Class fenlario_io
     Try
       Dim fs As FileStream = New FileStream( _
        strFilename, FileMode.Open, FileAccess.Read, FileShare.ReadWrite, &H8)
-      Dim br As New BinaryReader(fs)
-      fs.Seek((intDataNum - 1) * intRecordLength, SeekOrigin.Begin)
-      ' Any failure, including a missing file, returns an empty string, the same as an empty
-      ' stored value.
-      Return br.ReadString
+      ' Closing the reader also closes fs.
+      Using br As New BinaryReader(fs)
+        fs.Seek((intDataNum - 1) * intRecordLength, SeekOrigin.Begin)
+        ' Any failure, including a missing file, returns an empty string, the same as an empty
+        ' stored value.
+        Return br.ReadString
+      End Using
     Catch Ex As Exception
       Return ""
     End Try
@@ -577,9 +579,12 @@ Public Class fenlario_io
 
     FileOpen(filNumber, strFilename, OpenMode.Random, _
       OpenAccess.ReadWrite, OpenShare.Shared, intRecLength)
-    ' Record numbers start at 1.
-    FilePut(filNumber, strValue, intLocation)
-    FileClose(filNumber)
+    ' Record numbers start at 1. The file is closed even when the value does not fit the record.
+    Try
+      FilePut(filNumber, strValue, intLocation)
+    Finally
+      FileClose(filNumber)
+    End Try
 
   End Sub
 

@@ -101,6 +101,8 @@ Public Class IoTests
         Assert.True(fblnRndBinWrite(F("r3"), "二番目", 2, 16))
         Assert.Equal("二番目", fstrRndBinRead(F("r3"), 2, 16))
         Assert.Equal("first", fstrRndBinRead(F("r3"), 1, 16))
+        ' The read leaves the file free.
+        File.Open(F("r3"), FileMode.Open, FileAccess.ReadWrite, FileShare.None).Close()
         Assert.Equal("", fstrRndBinRead(F("missing"), 1, 16))
 
         prcRndAscWrite(F("r4"), 16, 2, "second")
