@@ -63,7 +63,7 @@ Public Class fenlario_db
     Friend Shared Function fblnTableCreate(ByVal strProvider As String, _
                                              ByVal strTableName As String, _
                                              ByVal strColumnName As String) As Boolean
-        Dim dbConn As Data.OleDb.OleDbConnection
+        Dim dbConn As Data.OleDb.OleDbConnection = Nothing
         Dim dbComm As Data.OleDb.OleDbCommand
         Try
             dbConn = New System.Data.OleDb.OleDbConnection(strProvider)
@@ -76,6 +76,7 @@ Public Class fenlario_db
             dbConn.Dispose()
             Return True
         Catch ex As Exception
+            If dbConn IsNot Nothing Then dbConn.Dispose()
             Return False
         End Try
     End Function
@@ -85,8 +86,9 @@ Public Class fenlario_db
     ' -------------------------------------------------------------------------------
     Friend Shared Function fblnTableDelete(ByVal strProvider As String, _
                                              ByVal strTableName As String) As Boolean
+        Dim dbConn As System.Data.OleDb.OleDbConnection = Nothing
         Try
-            Dim dbConn As New System.Data.OleDb.OleDbConnection(strProvider)
+            dbConn = New System.Data.OleDb.OleDbConnection(strProvider)
             Dim dbComm As System.Data.OleDb.OleDbCommand = dbConn.CreateCommand()
             dbComm.CommandText = "DROP TABLE " & strTableName
             dbConn.Open()
@@ -95,6 +97,7 @@ Public Class fenlario_db
             dbConn.Dispose()
             Return True
         Catch ex As Exception
+            If dbConn IsNot Nothing Then dbConn.Dispose()
             Return False
         End Try
     End Function
@@ -106,19 +109,20 @@ Public Class fenlario_db
     Friend Shared Function fblnRecordInsert(ByVal strProvider As String, _
                                             ByVal strTableName As String, _
                                             ByVal strValue As String) As Boolean
-        Dim dbConn As System.Data.OleDb.OleDbConnection
+        Dim dbConn As System.Data.OleDb.OleDbConnection = Nothing
         Dim dbComm As System.Data.OleDb.OleDbCommand
         Try
             dbConn = New System.Data.OleDb.OleDbConnection(strProvider)
             dbComm = dbConn.CreateCommand()
             dbConn.Open()
             dbComm.CommandText = "INSERT INTO " & strTableName & _
-             " VALUES (" & strValue & "')"
+             " VALUES (" & strValue & ")"
             dbComm.ExecuteNonQuery()
             dbConn.Close()
             dbConn.Dispose()
             Return True
         Catch ex As Exception
+            If dbConn IsNot Nothing Then dbConn.Dispose()
             Return False
         End Try
     End Function
@@ -132,7 +136,7 @@ Public Class fenlario_db
                                             ByVal intID As Integer, _
                                             ByVal strColumnName As String, _
                                             ByVal strValue As String) As Boolean
-        Dim dbConn As System.Data.OleDb.OleDbConnection
+        Dim dbConn As System.Data.OleDb.OleDbConnection = Nothing
         Dim dbComm As System.Data.OleDb.OleDbCommand
         Try
             dbConn = New System.Data.OleDb.OleDbConnection(strProvider)
@@ -146,6 +150,7 @@ Public Class fenlario_db
             dbConn.Dispose()
             Return True
         Catch ex As Exception
+            If dbConn IsNot Nothing Then dbConn.Dispose()
             Return False
         End Try
     End Function
@@ -157,7 +162,7 @@ Public Class fenlario_db
                                             ByVal strTableName As String, _
                                             ByVal strIdName As String, _
                                             ByVal intID As Integer) As Boolean
-        Dim dbConn As System.Data.OleDb.OleDbConnection
+        Dim dbConn As System.Data.OleDb.OleDbConnection = Nothing
         Dim dbComm As System.Data.OleDb.OleDbCommand
         Try
             dbConn = New System.Data.OleDb.OleDbConnection(strProvider)
@@ -170,6 +175,7 @@ Public Class fenlario_db
             dbConn.Dispose()
             Return True
         Catch ex As Exception
+            If dbConn IsNot Nothing Then dbConn.Dispose()
             Return False
         End Try
     End Function

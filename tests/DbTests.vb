@@ -49,9 +49,9 @@ Public Class DbTests
     <Fact>
     Public Sub RecordsAreInsertedUpdatedAndDeleted()
         Assert.True(fblnTableCreate(con, "members", "id INTEGER, name TEXT"))
-        Assert.True(fblnRecordInsert(con, "members", "1, '山田"))
-        Assert.True(fblnRecordInsert(con, "members", "2, 'Sato"))
-        Assert.False(fblnRecordInsert(con, "members", "3, 'Ito'"))
+        Assert.True(fblnRecordInsert(con, "members", "1, '山田'"))
+        Assert.True(fblnRecordInsert(con, "members", "2, 'Sato'"))
+        Assert.False(fblnRecordInsert(con, "missing", "3, 'Ito'"))
         Assert.True(fblnRecordUpdate(con, "members", "id", 1, "name", "O'Brien"))
         Assert.True(fblnRecordUpdate(con, "members", "id", 2, "name", Nothing))
         Assert.Equal({"1|O'Brien", "2|"}, Rows("SELECT id, name FROM members ORDER BY id"))
