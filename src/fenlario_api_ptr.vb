@@ -78,6 +78,7 @@ Public Class fenlario_api_ptr
         Catch ex As Exception
             Dim strMsg As String
             strMsg = "fncintPaperIndexGet Error : " & vbCrLf & ex.Message
+            MessageBox.Show(strMsg)
             Return 0
         End Try
     End Function
@@ -119,6 +120,7 @@ Public Class fenlario_api_ptr
         Catch ex As Exception
             Dim strMsg As String
             strMsg = "fncstrPaperNameGet Error : " & vbCrLf & ex.Message
+            MessageBox.Show(strMsg)
             Return ""
         End Try
     End Function
