@@ -16,8 +16,8 @@ Public Class fenlario_cursor
                                     ByVal cxDesired As Long, _
                                     ByVal cyDesired As Long, _
                                     ByVal fuLoad As Long) As Long
-    Private Declare Function SetCursor Lib "user32.dll" (ByVal hCursor As Long) As Long
-    Private Declare Function DestroyCursor Lib "user32.dll" (ByVal hCursor As Long) As Long
+    Private Declare Function SetCursor Lib "user32.dll" (ByVal hCursor As IntPtr) As IntPtr
+    Private Declare Function DestroyCursor Lib "user32.dll" (ByVal hCursor As IntPtr) As Integer
     Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As Long) As Long
 
 
@@ -31,7 +31,7 @@ Public Class fenlario_cursor
     Private Const OBM_ZOOM As Integer = 32748            ' サイズの最大化　1つ目 6
     Private Const OBM_RESTORE As Integer = 32747         ' サイズ復旧 閉じる下の2 7
 
-    Private Const OBM_REDUCED As Integer = 32476         '上のアイコン（縮小）薄いバージョン9
+    Private Const OBM_REDUCED As Integer = 32746         '上のアイコン（縮小）薄いバージョン9
     Private Const OBM_ZOOMD As Integer = 32745           '最大化　薄い　8
     Private Const OBM_RESTORED As Integer = 32744        '復元　薄い　9
     Private Const OBM_UPARROWD As Integer = 32743        '細い上▲腕の外に出るもの小さい　10
@@ -102,8 +102,8 @@ Public Class fenlario_cursor
     Private Const LR_SHARD As Long = &H8000&
     Private Const LR_VGACOLOR As Integer = &H80
 
-    Private hCursor As Long
-    Private hOldCursor As Long
+    Private hCursor As IntPtr
+    Private hOldCursor As IntPtr
 
 
     Private Sub Form_MouseMove(ByVal Button As Integer, ByVal Shift As Integer, _
