@@ -804,12 +804,13 @@ Public Class fenlario_img
         Runtime.InteropServices.Marshal.Copy(dBmpScan0, dBmpBuf, 0, dStrideBytes)
 
         Dim c As Color
+        Dim intPixelBytes As Integer = Image.GetPixelFormatSize(sBmp.PixelFormat) \ 8
         For y As Integer = 0 To sBmp.Height - 1
             For x As Integer = 0 To sBmp.Width - 1
                 ' Bytes are read as B, G, R, the memory order GDI+ uses, from pixel (x, y) at
                 ' y * Stride + x * the bytes per pixel (3 for 24bpp, 4 for 32bpp), and its result
                 ' goes to y * the result's Stride + x.
-                Dim i As Integer = y * sBmpLockObj.Stride + x * (Image.GetPixelFormatSize(sBmp.PixelFormat) \ 8)
+                Dim i As Integer = y * sBmpLockObj.Stride + x * intPixelBytes
                 c = Color.FromArgb(sBmpBuf(i + 2), _
                                    sBmpBuf(i + 1), _
                                    sBmpBuf(i + 0))
