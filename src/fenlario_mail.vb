@@ -607,10 +607,11 @@ Public Class fenlario_mail
         encodedtext = ""
       Else
         strResult += mch.Groups("preascii").Value
-        If mch.Groups("encoding").Value.ToUpper = "B" OrElse mch.Groups("encoding").Value.ToUpper = "Q" Then
+        Dim strEncoding As String = mch.Groups("encoding").Value.ToUpper
+        If strEncoding = "B" OrElse strEncoding = "Q" Then
           Dim arrchBodyText As Char() = mch.Groups("encodedtext").Value.ToCharArray
           Dim byteBodyText As Byte()
-          If mch.Groups("encoding").Value.ToUpper = "B" Then
+          If strEncoding = "B" Then
             byteBodyText = Convert.FromBase64CharArray(arrchBodyText, 0, arrchBodyText.Length)
           Else
             'Q: "_" は空白、"=XX" は16進のバイト
