@@ -21,12 +21,12 @@ Public Class fenlario_net
             res = req.GetResponse()
             s = res.GetResponseStream
             Using sr As New StreamReader(s, ec)
-                Dim cout(256) As Char
-                len = sr.Read(cout, 0, 256)
+                Dim chrBuffer(256) As Char
+                len = sr.Read(chrBuffer, 0, 256)
                 Do While len > 0
-                    strLine = New String(cout, 0, len)
+                    strLine = New String(chrBuffer, 0, len)
                     strSrc = strSrc & strLine
-                    len = sr.Read(cout, 0, 256)
+                    len = sr.Read(chrBuffer, 0, 256)
                 Loop
             End Using
 
@@ -45,39 +45,39 @@ Public Class fenlario_net
     Public Shared Function fstrWebRequestPostData(ByVal strUri As String, ByVal strValue As String, ByVal ec As Encoding, ByVal blnConsoleWrite As Boolean) As String
 
         Dim postData As String
-        Dim britePostData As Byte()
+        Dim bytePostData As Byte()
         Dim req As System.Net.WebRequest
         Dim res As System.Net.WebResponse
         Dim resData As String
-        Dim strReturn As String
+        Dim strLog As String
 
         Try
             If blnConsoleWrite = True Then
-                strReturn = "■fstrWebRequestPostData : ( " & Now.ToString("yyyy/MM/dd HH:mm:ss") & " )" _
+                strLog = "■fstrWebRequestPostData : ( " & Now.ToString("yyyy/MM/dd HH:mm:ss") & " )" _
                             & vbCrLf & "    Uri      : " & strUri _
                             & vbCrLf & "    SendData : " & strValue
-                Debug.WriteLine(strReturn)
+                Debug.WriteLine(strLog)
             End If
 
             postData = "data=" & System.Web.HttpUtility.UrlEncode(strValue, ec)
 
-            britePostData = System.Text.Encoding.ASCII.GetBytes(postData)
+            bytePostData = System.Text.Encoding.ASCII.GetBytes(postData)
 
             req = WebRequest.Create(strUri)
             req.Method = "POST"
             req.ContentType = "application/x-www-form-urlencoded"
-            req.ContentLength = britePostData.Length
+            req.ContentLength = bytePostData.Length
 
             Using reqStream As System.IO.Stream = req.GetRequestStream()
-                reqStream.Write(britePostData, 0, britePostData.Length)
+                reqStream.Write(bytePostData, 0, bytePostData.Length)
             End Using
 
             res = req.GetResponse()
 
             resData = ""
 
-            Using resStream As System.IO.StreamReader = New StreamReader(res.GetResponseStream())
-                resData = resStream.ReadToEnd()
+            Using sr As System.IO.StreamReader = New StreamReader(res.GetResponseStream())
+                resData = sr.ReadToEnd()
             End Using
 
             If blnConsoleWrite = True Then
@@ -96,30 +96,30 @@ Public Class fenlario_net
     Public Shared Function fstrGetWebRequest(ByVal strUri As String, ByVal strValue As String, ByVal ec As Encoding, ByVal blnConsoleWrite As Boolean) As String
 
         Dim postData As String
-        Dim britePostData As Byte()
+        Dim bytePostData As Byte()
         Dim req As System.Net.WebRequest
         Dim res As System.Net.WebResponse
         Dim resData As String
-        Dim strReturn As String
+        Dim strLog As String
         Dim strBracket As String()
-        Dim len As Long
+        Dim lngLoop As Long
         Dim left As String
         Dim right As String
 
         Try
             If blnConsoleWrite = True Then
-                strReturn = "■fstrWebRequestPostData : ( " & Now.ToString("yyyy/MM/dd HH:mm:ss") & " )" _
+                strLog = "■fstrWebRequestPostData : ( " & Now.ToString("yyyy/MM/dd HH:mm:ss") & " )" _
                             & vbCrLf & "    Uri      : " & strUri _
                             & vbCrLf & "    SendData : " & strValue
-                Debug.WriteLine(strReturn)
+                Debug.WriteLine(strLog)
             End If
 
             strBracket = strValue.Split(New Char() {"&"c})
             postData = ""
-            For len = 0 To strBracket.Length - 1
+            For lngLoop = 0 To strBracket.Length - 1
 
-                left = fenlario.fstrGetString(strBracket(len), "=", False, False)
-                right = fenlario.fstrGetString(strBracket(len), "=", True, False)
+                left = fenlario.fstrGetString(strBracket(lngLoop), "=", False, False)
+                right = fenlario.fstrGetString(strBracket(lngLoop), "=", True, False)
 
                 postData = postData & "&" & left & "=" & System.Web.HttpUtility.UrlEncode(right, ec)
 
@@ -127,23 +127,23 @@ Public Class fenlario_net
             postData = postData.TrimStart(New Char() {"&"c})
 
 
-            britePostData = System.Text.Encoding.ASCII.GetBytes(postData)
+            bytePostData = System.Text.Encoding.ASCII.GetBytes(postData)
 
             req = WebRequest.Create(strUri)
             req.Method = "POST"
             req.ContentType = "application/x-www-form-urlencoded"
-            req.ContentLength = britePostData.Length
+            req.ContentLength = bytePostData.Length
 
             Using reqStream As System.IO.Stream = req.GetRequestStream()
-                reqStream.Write(britePostData, 0, britePostData.Length)
+                reqStream.Write(bytePostData, 0, bytePostData.Length)
             End Using
 
             res = req.GetResponse()
 
             resData = ""
 
-            Using resStream As System.IO.StreamReader = New StreamReader(res.GetResponseStream())
-                resData = resStream.ReadToEnd()
+            Using sr As System.IO.StreamReader = New StreamReader(res.GetResponseStream())
+                resData = sr.ReadToEnd()
             End Using
 
             If blnConsoleWrite = True Then
@@ -162,50 +162,50 @@ Public Class fenlario_net
     Public Shared Function fstrWebRequestPostData(ByVal strUri As String, ByVal strValues() As String, ByVal ec As Encoding, ByVal blnConsoleWrite As Boolean) As String
 
         Dim postData As String
-        Dim britePostData As Byte()
+        Dim bytePostData As Byte()
         Dim req As System.Net.WebRequest
         Dim res As System.Net.WebResponse
         Dim resData As String
-        Dim strReturn As String
+        Dim strLog As String
         Dim i As Long
-        Dim len As Long
+        Dim lngLoop As Long
 
         Try
             If blnConsoleWrite = True Then
-                strReturn = "■fstrWebRequestPostData : ( " & Now.ToString("yyyy/MM/dd HH:mm:ss") & " )" _
+                strLog = "■fstrWebRequestPostData : ( " & Now.ToString("yyyy/MM/dd HH:mm:ss") & " )" _
                             & vbCrLf & "    Uri      : " & strUri & vbCrLf
                 For i = 0 To strValues.Length - 1
-                    strReturn = strReturn & "    SendData : " & strValues(i) & vbCrLf
+                    strLog = strLog & "    SendData : " & strValues(i) & vbCrLf
                 Next
-                Debug.WriteLine(strReturn)
+                Debug.WriteLine(strLog)
             End If
 
             postData = ""
-            For len = 0 To strValues.Length - 1
-                If strValues(len) <> "" Then
-                    postData = postData & fenlario.fstrGetString(strValues(len), "=", False, False) & "=" & System.Web.HttpUtility.UrlEncode(fenlario.fstrGetString(strValues(len), "=", True, False), ec) & "&"
+            For lngLoop = 0 To strValues.Length - 1
+                If strValues(lngLoop) <> "" Then
+                    postData = postData & fenlario.fstrGetString(strValues(lngLoop), "=", False, False) & "=" & System.Web.HttpUtility.UrlEncode(fenlario.fstrGetString(strValues(lngLoop), "=", True, False), ec) & "&"
                 End If
             Next
             postData = postData.TrimEnd(New Char() {"&"c})
             Debug.WriteLine(postData)
 
-            britePostData = System.Text.Encoding.ASCII.GetBytes(postData)
+            bytePostData = System.Text.Encoding.ASCII.GetBytes(postData)
 
             req = WebRequest.Create(strUri)
             req.Method = "POST"
             req.ContentType = "application/x-www-form-urlencoded"
-            req.ContentLength = britePostData.Length
+            req.ContentLength = bytePostData.Length
 
             Using reqStream As System.IO.Stream = req.GetRequestStream()
-                reqStream.Write(britePostData, 0, britePostData.Length)
+                reqStream.Write(bytePostData, 0, bytePostData.Length)
             End Using
 
             res = req.GetResponse()
 
             resData = ""
 
-            Using resStream As System.IO.StreamReader = New StreamReader(res.GetResponseStream())
-                resData = resStream.ReadToEnd()
+            Using sr As System.IO.StreamReader = New StreamReader(res.GetResponseStream())
+                resData = sr.ReadToEnd()
             End Using
 
             If blnConsoleWrite = True Then
