@@ -69,7 +69,7 @@ Public Class fenlario_io
     fs.Read(bytes, 0, intRecLen)
     fs.Close()
 
-    Return encAsc.GetString(bytes).ToString()
+    Return encAsc.GetString(bytes)
   End Function
 #End Region
 
@@ -630,22 +630,22 @@ Public Class fenlario_io
 
     Try
       strMsg = Format(Now, "yyyy/MM/dd HH:mm:ss") & vbTab & strMsg
-      Dim strLogFilename As String = IO.Path.GetDirectoryName(strFilename)
+      Dim strLogFolder As String = IO.Path.GetDirectoryName(strFilename)
       Dim i As Integer
       ' The directory is never created; if it is missing, the method returns False and writes
       ' nothing.
-      If System.IO.Directory.Exists(strLogFilename) Then
+      If System.IO.Directory.Exists(strLogFolder) Then
         '-----------------------------------------
         'ログファイルが存在していたらログファイルの内容をオープンする。
         Dim strErrLog() As String
         Dim intLogLineNum As Integer
         If System.IO.File.Exists(strFilename) Then
-          Dim fs As New StreamReader(strFilename, System.Text.Encoding.GetEncoding(932))
+          Dim sr As New StreamReader(strFilename, System.Text.Encoding.GetEncoding(932))
           ' Splits on the LF, which ends a line written with CRLF or LF alone. An entry keeps
           ' any CR before it, which the Replace calls below strip.
-          strErrLog = fs.ReadToEnd.Split(vbLf)
-          fs.Close()
-          fs = Nothing
+          strErrLog = sr.ReadToEnd.Split(vbLf)
+          sr.Close()
+          sr = Nothing
           intLogLineNum = strErrLog.Length
         Else
           intLogLineNum = 0
