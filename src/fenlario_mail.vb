@@ -46,8 +46,7 @@ Public Class fenlario_mail
     Dim strarrMailHistory() As String = strMailHistory.Split(",")
     Array.Sort(strarrMailHistory)
     strDeleteItem = strDeleteItem.ToLower
-    Dim strMailDeleteList As String = strDeleteItem
-    Dim strarrMailDeleteList() As String = strMailDeleteList.Split(",")
+    Dim strarrMailDeleteList() As String = strDeleteItem.Split(",")
     Array.Sort(strarrMailDeleteList)
     strPastItem = ""
     Dim listMailReceived As ArrayList = New ArrayList
@@ -128,7 +127,7 @@ Public Class fenlario_mail
 
 
           '以前チェック対象となったメールかチェック
-          Dim listHistorySearch As ArrayList = New ArrayList
+          Dim listHistorySearch As ArrayList
           listHistorySearch = fenlario.falstGetIndexs( _
                                               strarrMailHistory _
                                              , strReceivedMailId _
@@ -203,24 +202,22 @@ Public Class fenlario_mail
   Shared Function fstrCheckDeleteItem(ByVal strReceiveItem As String _
                     , ByVal strDeleteItem As String _
                     ) As String
-    Dim strarrReveiceItem() As String
+    Dim strarrReceiveItem() As String
     Dim strarrDeleteItem() As String
     Dim strResult As String = ""
 
     If strReceiveItem <> "" AndAlso strDeleteItem <> "" Then
       strReceiveItem = strReceiveItem.ToLower
-      Dim strCheckReceiveItem As String = strReceiveItem
-      strarrReveiceItem = strCheckReceiveItem.Split(",")
-      Array.Sort(strarrReveiceItem)
+      strarrReceiveItem = strReceiveItem.Split(",")
+      Array.Sort(strarrReceiveItem)
       strDeleteItem = strDeleteItem.ToLower
-      Dim strCheckDeleteItem As String = strDeleteItem
-      strarrDeleteItem = strCheckDeleteItem.Split(",")
+      strarrDeleteItem = strDeleteItem.Split(",")
       Array.Sort(strarrDeleteItem)
 
       Dim lngLoop As Long
       Dim lngSearch() As Long
       For lngLoop = 0 To strarrDeleteItem.Length - 1
-        lngSearch = fenlario.flngGetIndexs(strarrReveiceItem, strarrDeleteItem(lngLoop), fenlario._MatchCondition.Equal, False)
+        lngSearch = fenlario.flngGetIndexs(strarrReceiveItem, strarrDeleteItem(lngLoop), fenlario._MatchCondition.Equal, False)
         If Not lngSearch Is Nothing Then
           strResult = strResult + strarrDeleteItem(lngLoop) + ","
         End If
@@ -407,9 +404,9 @@ Public Class fenlario_mail
         End If
       Case _MailHeaderItem.Date
         strItemName = "Date"
-        Dim strarrResponsDate() As String = fstrGetValueFromMailHeader(strHeader, strItemName, True)
-        If strarrResponsDate.Length > 0 Then
-          Dim datResponseDate As Date = fenlario.fdatCDate(strarrResponsDate(0))
+        Dim strarrResponseDate() As String = fstrGetValueFromMailHeader(strHeader, strItemName, True)
+        If strarrResponseDate.Length > 0 Then
+          Dim datResponseDate As Date = fenlario.fdatCDate(strarrResponseDate(0))
           strResult = datResponseDate
         Else
           '取れない場合には受信の時間を渡す。
