@@ -25,13 +25,11 @@ Public Class fenlario_img
                                             ByVal colBlank As Color) As Bitmap
         Dim i, j As Integer
         Dim SumW As Integer
-        Dim img_upper As Bitmap = BmpUpper
-        Dim img_lower As Bitmap = BmpLower
 
-        Dim width_upper As Integer = img_upper.Width
-        Dim height_upper As Integer = img_upper.Height
-        Dim width_lower As Integer = img_lower.Width
-        Dim height_lower As Integer = img_lower.Height
+        Dim width_upper As Integer = BmpUpper.Width
+        Dim height_upper As Integer = BmpUpper.Height
+        Dim width_lower As Integer = BmpLower.Width
+        Dim height_lower As Integer = BmpLower.Height
 
         'サイズの調節
         Select Case Adjust
@@ -69,14 +67,14 @@ Public Class fenlario_img
                 ' Every pixel goes through fenlario.fstrGetHexColor here and back through
                 ' fenlario.fcolFromHexColor below, so the result keeps only what that string form
                 ' holds.
-                BmpUpper_Original(i, j) = fenlario.fstrGetHexColor(img_upper.GetPixel(i, j))
+                BmpUpper_Original(i, j) = fenlario.fstrGetHexColor(BmpUpper.GetPixel(i, j))
             Next
         Next
         Dim BmpLower_Original(width_lower - 1, height_lower - 1) As String
         'Bitmap→stringへ
         For i = 0 To width_lower - 1
             For j = 0 To height_lower - 1
-                BmpLower_Original(i, j) = fenlario.fstrGetHexColor(img_lower.GetPixel(i, j))
+                BmpLower_Original(i, j) = fenlario.fstrGetHexColor(BmpLower.GetPixel(i, j))
             Next
         Next
 
@@ -131,13 +129,11 @@ Public Class fenlario_img
                                             ByVal Adjust As _AdjustSize, _
                                             ByVal colBlank As Color) As Bitmap
         Dim SumW, SumH As Integer
-        Dim img_upper As Bitmap = BmpUpper
-        Dim img_lower As Bitmap = BmpLower
 
-        Dim width_upper As Integer = img_upper.Width
-        Dim height_upper As Integer = img_upper.Height
-        Dim width_lower As Integer = img_lower.Width
-        Dim height_lower As Integer = img_lower.Height
+        Dim width_upper As Integer = BmpUpper.Width
+        Dim height_upper As Integer = BmpUpper.Height
+        Dim width_lower As Integer = BmpLower.Width
+        Dim height_lower As Integer = BmpLower.Height
 
         'サイズの調節
         Select Case Adjust
@@ -171,8 +167,8 @@ Public Class fenlario_img
         gn.Clear(colBlank)
         ' Passing width and height draws at pixel size regardless of resolution. The lower picture
         ' starts at y = height_upper, so the two never overlap. Neither input is disposed.
-        gn.DrawImage(img_upper, x_upper, y_upper, img_upper.Width, img_upper.Height)
-        gn.DrawImage(img_lower, x_lower, y_lower, img_lower.Width, img_lower.Height)
+        gn.DrawImage(BmpUpper, x_upper, y_upper, BmpUpper.Width, BmpUpper.Height)
+        gn.DrawImage(BmpLower, x_lower, y_lower, BmpLower.Width, BmpLower.Height)
         gn.Dispose()
         Return bmpNew
     End Function
@@ -186,13 +182,11 @@ Public Class fenlario_img
                                             ByVal colBlank As Color) As Bitmap
         Dim i, j As Integer
         Dim SumH As Integer
-        Dim img_left As Bitmap = BmpLeft
-        Dim img_right As Bitmap = BmpRight
 
-        Dim width_left As Integer = img_left.Width
-        Dim height_left As Integer = img_left.Height
-        Dim width_right As Integer = img_right.Width
-        Dim height_right As Integer = img_right.Height
+        Dim width_left As Integer = BmpLeft.Width
+        Dim height_left As Integer = BmpLeft.Height
+        Dim width_right As Integer = BmpRight.Width
+        Dim height_right As Integer = BmpRight.Height
 
         'サイズの調節
         Select Case Adjust
@@ -224,14 +218,14 @@ Public Class fenlario_img
         'Bitmap→stringへ
         For i = 0 To width_left - 1
             For j = 0 To height_left - 1
-                BmpLeft_Original(i, j) = fenlario.fstrGetHexColor(img_left.GetPixel(i, j))
+                BmpLeft_Original(i, j) = fenlario.fstrGetHexColor(BmpLeft.GetPixel(i, j))
             Next
         Next
         Dim BmpRight_Original(width_right - 1, height_right - 1) As String
         'Bitmap→stringへ
         For i = 0 To width_right - 1
             For j = 0 To height_right - 1
-                BmpRight_Original(i, j) = fenlario.fstrGetHexColor(img_right.GetPixel(i, j))
+                BmpRight_Original(i, j) = fenlario.fstrGetHexColor(BmpRight.GetPixel(i, j))
             Next
         Next
 
@@ -295,13 +289,11 @@ Public Class fenlario_img
                                             ByVal colBlank As Color) As Bitmap
         Dim x_left, x_right, y_left, y_right As Single
         Dim SumW, SumH As Integer
-        Dim img_left As Bitmap = BmpLeft
-        Dim img_right As Bitmap = BmpRight
 
-        Dim width_left As Integer = img_left.Width
-        Dim height_left As Integer = img_left.Height
-        Dim width_right As Integer = img_right.Width
-        Dim height_right As Integer = img_right.Height
+        Dim width_left As Integer = BmpLeft.Width
+        Dim height_left As Integer = BmpLeft.Height
+        Dim width_right As Integer = BmpRight.Width
+        Dim height_right As Integer = BmpRight.Height
 
         SumW = width_left + width_right
         'サイズの調節
@@ -332,8 +324,8 @@ Public Class fenlario_img
         Dim bmpNew As New Bitmap(SumW, SumH, Imaging.PixelFormat.Format32bppArgb)
         Dim gn As Graphics = Graphics.FromImage(bmpNew)
         gn.Clear(colBlank)
-        gn.DrawImage(img_left, x_left, y_left, img_left.Width, img_left.Height)
-        gn.DrawImage(img_right, x_right, y_right, img_right.Width, img_right.Height)
+        gn.DrawImage(BmpLeft, x_left, y_left, BmpLeft.Width, BmpLeft.Height)
+        gn.DrawImage(BmpRight, x_right, y_right, BmpRight.Width, BmpRight.Height)
         gn.Dispose()
         Return bmpNew
 
