@@ -99,7 +99,7 @@ Public Class fenlario_cursor
     Private Const LR_LOADMAP3DCOLOR As Integer = &H1000
     Private Const LR_LOADTRANSPARENT As Integer = &H20
     Private Const LR_MONOCHROME As Integer = &H1
-    Private Const LR_SHARD As Long = &H8000&
+    Private Const LR_SHARED As Long = &H8000&
     Private Const LR_VGACOLOR As Integer = &H80
 
     Private hCursor As IntPtr
