@@ -72,7 +72,6 @@ Public Class dlgVerifyOverWrite
 
         ' InitializeComponent() 呼び出しの後で初期化を追加します。
 
-        Dim strSoftName As String = SoftwareName
         Dim objIcon As Icon
         Dim fiFrom, fiTo As System.IO.FileInfo
         Dim intLabelMaxlength As Integer
@@ -87,9 +86,9 @@ Public Class dlgVerifyOverWrite
         blnShowOption = ShowOption
 
         'タイトルバーにソフトウェア名を表示
-        If strSoftName <> "" Then
+        If SoftwareName <> "" Then
             '任意のソフトウェア名を指定した場合
-            Me.Text = strSoftName & " ／ ファイルの上書きの確認"
+            Me.Text = SoftwareName & " ／ ファイルの上書きの確認"
         End If
 
         'アイコンの設定
@@ -194,7 +193,7 @@ Public Class dlgVerifyOverWrite
     '///	</summary>
     '///	<param name="sender"></param>
     '///	<param name="e"></param>
-    Private Sub dlgVerifyRewrite_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
+    Private Sub dlgVerifyOverWrite_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
 
         '再度メッセージを表示するかどうか
         Me.blnVerifyMessage = Not Me.chkNoNextMessage.Checked
