@@ -6,8 +6,8 @@ Public Class fenlario_db
     ' -------------------------------------------------------------------------------
     Friend Shared Function fblnTableExist(ByVal strProvider As String, _
                                             ByVal strTableName As String) As Boolean
-        For Each itmp In fstrGetTableNames(strProvider)
-            If strTableName.ToLower = itmp.ToLower Then Return True
+        For Each strName In fstrGetTableNames(strProvider)
+            If strTableName.ToLower = strName.ToLower Then Return True
         Next
         Return False
     End Function
@@ -34,7 +34,7 @@ Public Class fenlario_db
     End Function
 
     Friend Shared Function fstrGetTableNames2(ByVal strProvider As String) As String()
-        Dim strT(65535) As String
+        Dim strTables(65535) As String
         Dim con As New System.Data.OleDb.OleDbConnection(strProvider)
         con.Open()
         Try
@@ -44,17 +44,17 @@ Public Class fenlario_db
             Dim intCnt As Integer = 0
 
             For Each myRow In dt.Rows
-                strT(intCnt) = myRow("TABLE_NAME")
+                strTables(intCnt) = myRow("TABLE_NAME")
                 intCnt += 1
             Next
-            ReDim Preserve strT(intCnt - 1)
+            ReDim Preserve strTables(intCnt - 1)
 
         Catch ex As Exception
-            ReDim strT(0)
-            strT(0) = ""
+            ReDim strTables(0)
+            strTables(0) = ""
         End Try
         con.Close()
-        Return strT
+        Return strTables
     End Function
 
     ' -------------------------------------------------------------------------------
