@@ -35,12 +35,10 @@ Public Class fenlario_api_ptr2
 
     Public Sub SetPaperBinComboBox(ByVal strPrinterName As String)
         'IntPtrは互換性に問題 2009/04
-        Dim strBin As String = ""
         Dim sPort As String = Nothing
         Dim strPA As String
         Dim lngCntA As Long
         Dim lngrc As Long
-        Dim lngFindPosition As Long = -1
 
         lngrc = DeviceCapabilities(strPrinterName, sPort, DC_PAPERS, _
             Nothing, IntPtr.Zero)
